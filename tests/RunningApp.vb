@@ -30,7 +30,8 @@ Friend Class RunningApp
         uiThread.SetApartmentState(ApartmentState.STA)
         uiThread.Start()
         Form = WaitFor(Function() Application.OpenForms.OfType(Of main)().FirstOrDefault(Function(f) f.IsHandleCreated))
-        Ui(Function() Form.Visible)
+        ' The form's Load has run once it has logged its start
+        WaitFor(Function() LogLines().Length > 0)
     End Sub
 
     Function Ui(Of T)(ByVal f As Func(Of T)) As T
