@@ -83,6 +83,10 @@ Public Class JobTests
                    End Sub)
             app.Click(f.btnGo)
             RunningApp.WaitFor(Function() app.Ui(Function() f.lblInfo.Text <> "0"))
+            ' The live threads follow the track bar and the run goes on
+            app.ScrollThreads()
+            Dim before As Integer = CInt(app.Ui(Function() f.lblInfo.Text))
+            RunningApp.WaitFor(Function() CInt(app.Ui(Function() f.lblInfo.Text)) > before)
             app.Click(f.btnGo)
             Assert.Equal("Start", app.Ui(Function() f.btnGo.Text))
             Dim done As String = app.Ui(Function() f.lblInfo.Text)
@@ -121,8 +125,8 @@ Public Class JobTests
             app.Ui(Sub()
                        f.txtItterations.Text = "4"
                        f.lblThreads.Text = ""
-                       GetType(TrackBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.trkThreads, {EventArgs.Empty})
                    End Sub)
+            app.ScrollThreads()
             Assert.Equal({"1", "4"}, app.Ui(Function() {f.lblThreads.Text, f.lblTotal.Text}))
         End Using
     End Sub

@@ -49,6 +49,13 @@ Friend Class RunningApp
         Form.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 
+    ''' <summary>
+    ''' Moves nothing, but raises the track bar's Scroll as a user's move does.
+    ''' </summary>
+    Sub ScrollThreads()
+        Ui(Sub() GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form.trkThreads, {EventArgs.Empty}))
+    End Sub
+
     Function LogLines() As String()
         Return Ui(Function() Global.dbLoadGenerator.My.MyProject.Forms.logWindow.lstLog.Items.Cast(Of String)().ToArray())
     End Function
