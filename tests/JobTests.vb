@@ -40,13 +40,7 @@ Public Class JobTests
         RunningApp.Server("DELETE FROM loadruns")
         Using app As New RunningApp()
             Dim f As main = app.Form
-            app.Ui(Sub()
-                       f.txtConStr.Text = RunningApp.ConnectionString
-                       f.txtSql1.Text = "INSERT INTO loadruns VALUES (1)"
-                       f.txtItterations.Text = "3"
-                       f.txtSleep.Text = "10"
-                   End Sub)
-            app.Click(f.btnGo)
+            app.StartRun("INSERT INTO loadruns VALUES (1)", 3)
             Assert.Equal("Execution finished: Finished", app.CloseMessageBox())
             Assert.Equal({"3", "3", "Start"}, app.Ui(Function() {f.lblInfo.Text, f.lblTotal.Text, f.btnGo.Text}))
             Dim log As String() = app.LogLines()
@@ -59,14 +53,7 @@ Public Class JobTests
     <Fact>
     Sub AFailingStatementIsLoggedAndTheRunGoesOn()
         Using app As New RunningApp()
-            Dim f As main = app.Form
-            app.Ui(Sub()
-                       f.txtConStr.Text = RunningApp.ConnectionString
-                       f.txtSql1.Text = "SELEC 1"
-                       f.txtItterations.Text = "2"
-                       f.txtSleep.Text = "10"
-                   End Sub)
-            app.Click(f.btnGo)
+            app.StartRun("SELEC 1", 2)
             Assert.Equal("Execution finished: Finished", app.CloseMessageBox())
             Assert.Equal(2, app.LogLines().Count(Function(l) l.Contains(" - Error executing sql1. syntax error at or near ""SELEC""")))
         End Using
@@ -76,12 +63,7 @@ Public Class JobTests
     Sub StopEndsTheRun()
         Using app As New RunningApp()
             Dim f As main = app.Form
-            app.Ui(Sub()
-                       f.txtConStr.Text = RunningApp.ConnectionString
-                       f.txtItterations.Text = "1000"
-                       f.txtSleep.Text = "20"
-                   End Sub)
-            app.Click(f.btnGo)
+            app.StartRun("SELECT * FROM tblProducts", 1000)
             RunningApp.WaitFor(Function() app.Ui(Function() f.lblInfo.Text <> "0"))
             ' The live threads follow the track bar and the run goes on
             app.ScrollThreads()
@@ -98,14 +80,7 @@ Public Class JobTests
     <Fact>
     Sub ClearCacheRunsBeforeTheStatements()
         Using app As New RunningApp()
-            Dim f As main = app.Form
-            app.Ui(Sub()
-                       f.txtConStr.Text = RunningApp.ConnectionString
-                       f.txtItterations.Text = "1"
-                       f.txtSleep.Text = "10"
-                       f.chkClearCache.Checked = True
-                   End Sub)
-            app.Click(f.btnGo)
+            app.StartRun("SELECT * FROM tblProducts", 1, clearCache:=True)
             Assert.Equal("Execution finished: Finished", app.CloseMessageBox())
             Dim log As String() = app.LogLines()
             Assert.Contains(log, Function(l) l.EndsWith(" - Clearing cache"))

@@ -50,6 +50,20 @@ Friend Class RunningApp
     End Sub
 
     ''' <summary>
+    ''' Starts a run of one statement against the SQL Server stand-in, 10 ms apart.
+    ''' </summary>
+    Sub StartRun(ByVal sql As String, ByVal iterations As Integer, Optional ByVal clearCache As Boolean = False)
+        Ui(Sub()
+               Form.txtConStr.Text = ConnectionString
+               Form.txtSql1.Text = sql
+               Form.txtItterations.Text = iterations.ToString
+               Form.txtSleep.Text = "10"
+               Form.chkClearCache.Checked = clearCache
+           End Sub)
+        Click(Form.btnGo)
+    End Sub
+
+    ''' <summary>
     ''' Moves nothing, but raises the track bar's Scroll as a user's move does.
     ''' </summary>
     Sub ScrollThreads()
