@@ -94,38 +94,54 @@ Public Class main
 
 
     ''' <summary>
-    ''' Every call comes from the UI thread: Form1_Load, or increaseLabel after Invoke.
+    ''' Calls from the worker threads in increaseLabel are passed to the UI thread, which owns the log.
     ''' </summary>
     Private Sub insertLog(ByVal sLogText As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf insertLog), sLogText)
+            Return
+        End If
         'Insert text into log
         logWindow.lstLog.Items.Add(Now & " - " & sLogText)
     End Sub
 
     ''' <summary>
-    ''' Each started thread runs this loop. The count and pause are read from the text boxes and
-    ''' converted to Integer, so non-numeric text throws on the worker thread. The For bound is
-    ''' evaluated once, so editing the count mid-run does not change a running loop.
+    ''' Each started thread runs this loop. The count and pause are read from the text boxes on the
+    ''' UI thread, and Val makes an empty box or other text 0. The For bound is evaluated once, so
+    ''' editing the count mid-run does not change a running loop.
     ''' </summary>
     Private Sub doSql1()
         'Execute the sql s
 
         Dim a As Integer
 
-        For a = 1 To txtItterations.Text
-            'Sleep a while
-            Thread.Sleep(txtSleep.Text)
+        ' Invoke throws InvalidOperationException once the form is closed. The program is then
+        ' ending, and so does the loop.
+        Try
+            For a = 1 To Val(uiText(txtItterations))
+                'Sleep a while
+                Thread.Sleep(Val(uiText(txtSleep)))
 
-            'Do sql 
+                'Do sql 
 
-            increaseLabel()
-        Next
+                increaseLabel()
+            Next
+        Catch ex As InvalidOperationException
+        End Try
 
     End Sub
 
     ''' <summary>
-    ''' Runs one iteration. It bumps the done counter, opens a new connection, optionally clears the
-    ''' server caches, then executes each non-empty statement from 1 to 8 in order on that one
-    ''' connection, logging each duration.
+    ''' Reads a text box on the UI thread, which owns it, for the worker threads.
+    ''' </summary>
+    Private Function uiText(ByVal oBox As TextBox) As String
+        Return Me.Invoke(New Func(Of String)(Function() oBox.Text))
+    End Function
+
+    ''' <summary>
+    ''' Runs one iteration on the worker thread that calls it. It bumps the done counter, opens a
+    ''' new connection, optionally clears the server caches, then executes each non-empty statement
+    ''' from 1 to 8 in order on that one connection, logging each duration.
     ''' </summary>
     Private Sub increaseLabel()
 
@@ -135,203 +151,207 @@ Public Class main
 
 
         'increase infolabel
-        'if the invokerequired property is true, it means that you must marshal the call to the thread that owns the control.
-        If Me.InvokeRequired Then
-            ' Invoke moves the whole iteration, including all SQL, onto the UI thread and blocks
-            ' the worker until it returns. Iterations from different threads therefore run one at
-            ' a time, and the threads differ only in when they wake from their sleep.
-            Dim d As New MethodInvoker(AddressOf increaseLabel)
-            Me.Invoke(d)
-        Else
+        ' Only the label and the finish check are marshalled to the UI thread, which owns them;
+        ' the SQL runs here on the worker thread, so the threads load the server at the same time
+        ' and the form stays responsive.
+        Me.Invoke(New MethodInvoker(Sub()
             'This is the part we want to run. it increases the label. 
             SyncLock lblInfo
                 ' A blank label counts as 0 so CInt does not fail.
                 If lblInfo.Text.Trim = "" Then lblInfo.Text = "0"
                 lblInfo.Text = CInt(lblInfo.Text) + 1
             End SyncLock
+        End Sub))
 
 
-            Dim cmd As SqlCommand
-            ' A fresh connection is opened for every iteration and closed once all eight
-            ' statements have run.
-            Dim con As New SqlConnection(txtConStr.Text)
-
-
+        Dim cmd As SqlCommand
+        ' A fresh connection is opened for every iteration and closed once all eight
+        ' statements have run. A connection that can't be opened is logged, the statements
+        ' then fail and are logged in turn, and the run goes on.
+        Dim con As New SqlConnection
+        Try
+            con.ConnectionString = uiText(txtConStr)
             con.Open()
-
-            cmd = New SqlCommand
-            cmd.Connection = con
-
-            'If user supplies this settings then purge the cache
-            If chkClearCache.Checked = True Then
-                ' DBCC FREEPROCCACHE clears cached plans and DBCC DROPCLEANBUFFERS drops clean
-                ' pages from the buffer pool, so the statements start cold. Both need server-level
-                ' permissions. A failure is only logged, and the statements still run.
-                insertLog("Clearing cache")
-                Try
-                    cmd.CommandText = "DBCC FREEPROCCACHE"
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    ' Inside Catch, Err holds the caught exception, so Err.Description is its
-                    ' message.
-                    If Err.Number > 0 Then
-                        insertLog("Error clearing cache freeproccache. " & Err.Description)
-                    End If
-                End Try
-
-                Try
-                    cmd.CommandText = "DBCC DROPCLEANBUFFERS"
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error clearing cache dropcleanbuffers. " & Err.Description)
-                    End If
-                End Try
-
+        Catch ex As Exception
+            If Err.Number > 0 Then
+                insertLog("Error opening connection. " & Err.Description)
             End If
+        End Try
+
+        cmd = New SqlCommand
+        cmd.Connection = con
+
+        'If user supplies this settings then purge the cache
+        If chkClearCache.Checked = True Then
+            ' DBCC FREEPROCCACHE clears cached plans and DBCC DROPCLEANBUFFERS drops clean
+            ' pages from the buffer pool, so the statements start cold. Both need server-level
+            ' permissions. A failure is only logged, and the statements still run.
+            insertLog("Clearing cache")
+            Try
+                cmd.CommandText = "DBCC FREEPROCCACHE"
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                ' Inside Catch, Err holds the caught exception, so Err.Description is its
+                ' message.
+                If Err.Number > 0 Then
+                    insertLog("Error clearing cache freeproccache. " & Err.Description)
+                End If
+            End Try
+
+            Try
+                cmd.CommandText = "DBCC DROPCLEANBUFFERS"
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error clearing cache dropcleanbuffers. " & Err.Description)
+                End If
+            End Try
+
+        End If
 
 
-            'Lets start with the rest of the sql statements
+        'Lets start with the rest of the sql statements
 
-            If txtSql1.Text <> "" Then
-                insertLog("Executing sql1")
-                cmd.CommandText = txtSql1.Text
-                Try
+        If uiText(txtSql1) <> "" Then
+            insertLog("Executing sql1")
+            cmd.CommandText = uiText(txtSql1)
+            Try
 
-                    ' Timing starts inside Try and stops after it, so a failed statement still
-                    ' gets a duration logged, measured up to the exception.
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
+                ' Timing starts inside Try and stops after it, so a failed statement still
+                ' gets a duration logged, measured up to the exception.
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
 
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql1. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql1 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql1. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql1 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql2.Text <> "" Then
-                insertLog("Executing sql2")
-                cmd.CommandText = txtSql2.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql2. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql2 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+        If uiText(txtSql2) <> "" Then
+            insertLog("Executing sql2")
+            cmd.CommandText = uiText(txtSql2)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql2. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql2 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql3.Text <> "" Then
-                insertLog("Executing sql3")
-                cmd.CommandText = txtSql3.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql3. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql3 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+        If uiText(txtSql3) <> "" Then
+            insertLog("Executing sql3")
+            cmd.CommandText = uiText(txtSql3)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql3. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql3 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql4.Text <> "" Then
-                insertLog("Executing sql4")
-                cmd.CommandText = txtSql4.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql4. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql4 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+        If uiText(txtSql4) <> "" Then
+            insertLog("Executing sql4")
+            cmd.CommandText = uiText(txtSql4)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql4. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql4 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql5.Text <> "" Then
-                insertLog("Executing sql5")
-                cmd.CommandText = txtSql5.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql5. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql5 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+        If uiText(txtSql5) <> "" Then
+            insertLog("Executing sql5")
+            cmd.CommandText = uiText(txtSql5)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql5. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql5 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql6.Text <> "" Then
-                insertLog("Executing sql6")
-                cmd.CommandText = txtSql6.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql6. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql6 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+        If uiText(txtSql6) <> "" Then
+            insertLog("Executing sql6")
+            cmd.CommandText = uiText(txtSql6)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql6. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql6 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql7.Text <> "" Then
-                insertLog("Executing sql7")
-                cmd.CommandText = txtSql7.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql7. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql7 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
+        If uiText(txtSql7) <> "" Then
+            insertLog("Executing sql7")
+            cmd.CommandText = uiText(txtSql7)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql7. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql7 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
-            If txtSql8.Text <> "" Then
-                insertLog("Executing sql8")
-                cmd.CommandText = txtSql8.Text
-                Try
-                    oStopWatch.Reset()
-                    oStopWatch.Start()
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    If Err.Number > 0 Then
-                        insertLog("Error executing sql8. " & Err.Description)
-                    End If
-                End Try
-                oStopWatch.Stop()
-                insertLog("sql8 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
-            End If
-
-
+        If uiText(txtSql8) <> "" Then
+            insertLog("Executing sql8")
+            cmd.CommandText = uiText(txtSql8)
+            Try
+                oStopWatch.Reset()
+                oStopWatch.Start()
+                cmd.ExecuteNonQuery()
+            Catch ex As Exception
+                If Err.Number > 0 Then
+                    insertLog("Error executing sql8. " & Err.Description)
+                End If
+            End Try
+            oStopWatch.Stop()
+            insertLog("sql8 time elapsed " & oStopWatch.ElapsedMilliseconds.ToString & "ms")
+        End If
 
 
-            con.Close()
 
 
-            'Check if we are done
+        con.Close()
+
+
+        'Check if we are done
+        Me.Invoke(New MethodInvoker(Sub()
             If CInt(lblInfo.Text) >= CInt(lblTotal.Text) Then
                 ' The run is done when the counter reaches threads × iterations, e.g. 4 threads ×
                 ' 100 = 400. All ten threads are aborted, including ones never started, and any
@@ -363,7 +383,7 @@ Public Class main
 
 
             End If
-        End If
+        End Sub))
 
     End Sub
 
@@ -449,9 +469,9 @@ Public Class main
     ''' </summary>
     Private Sub fixRunningThreads()
         If iNumThreads >= 1 Then
-            ' threadIsRunning counts a suspended background thread as running, so that thread goes
-            ' to Resume rather than Start.
-            If threadIsRunning(oT1.ThreadState) = False Then
+            ' Only a thread that was never started is started. A started one, running, suspended
+            ' or finished, is resumed if it is suspended.
+            If (oT1.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT1.Start()
             ElseIf threadIsSuspended(oT1.ThreadState) = True Then
                 oT1.Resume()
@@ -463,7 +483,7 @@ Public Class main
         End If
 
         If iNumThreads >= 2 Then
-            If threadIsRunning(oT2.ThreadState) = False Then
+            If (oT2.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT2.Start()
             ElseIf threadIsSuspended(oT2.ThreadState) = True Then
                 oT2.Resume()
@@ -475,7 +495,7 @@ Public Class main
         End If
 
         If iNumThreads >= 3 Then
-            If threadIsRunning(oT3.ThreadState) = False Then
+            If (oT3.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT3.Start()
             ElseIf threadIsSuspended(oT3.ThreadState) = True Then
                 oT3.Resume()
@@ -487,7 +507,7 @@ Public Class main
         End If
 
         If iNumThreads >= 4 Then
-            If threadIsRunning(oT4.ThreadState) = False Then
+            If (oT4.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT4.Start()
             ElseIf threadIsSuspended(oT4.ThreadState) = True Then
                 oT4.Resume()
@@ -500,7 +520,7 @@ Public Class main
 
 
         If iNumThreads >= 5 Then
-            If threadIsRunning(oT5.ThreadState) = False Then
+            If (oT5.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT5.Start()
             ElseIf threadIsSuspended(oT5.ThreadState) = True Then
                 oT5.Resume()
@@ -512,7 +532,7 @@ Public Class main
         End If
 
         If iNumThreads >= 6 Then
-            If threadIsRunning(oT6.ThreadState) = False Then
+            If (oT6.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT6.Start()
             ElseIf threadIsSuspended(oT6.ThreadState) = True Then
                 oT6.Resume()
@@ -524,7 +544,7 @@ Public Class main
         End If
 
         If iNumThreads >= 7 Then
-            If threadIsRunning(oT7.ThreadState) = False Then
+            If (oT7.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT7.Start()
             ElseIf threadIsSuspended(oT7.ThreadState) = True Then
                 oT7.Resume()
@@ -536,7 +556,7 @@ Public Class main
         End If
 
         If iNumThreads >= 8 Then
-            If threadIsRunning(oT8.ThreadState) = False Then
+            If (oT8.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT8.Start()
             ElseIf threadIsSuspended(oT8.ThreadState) = True Then
                 oT8.Resume()
@@ -548,7 +568,7 @@ Public Class main
         End If
 
         If iNumThreads >= 9 Then
-            If threadIsRunning(oT9.ThreadState) = False Then
+            If (oT9.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT9.Start()
             ElseIf threadIsSuspended(oT9.ThreadState) = True Then
                 oT9.Resume()
@@ -560,7 +580,7 @@ Public Class main
         End If
     
         If iNumThreads >= 10 Then
-            If threadIsRunning(oT10.ThreadState) = False Then
+            If (oT10.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
                 oT10.Start()
             ElseIf threadIsSuspended(oT10.ThreadState) = True Then
                 oT10.Resume()
@@ -596,12 +616,12 @@ Public Class main
     End Function
 
     ''' <summary>
-    ''' Matches both suspended and suspend-requested states, with or without the Background flag.
+    ''' Matches both suspended and suspend-requested states, whatever other flags are set, such as
+    ''' Background or WaitSleepJoin for a thread suspended while it sleeps.
     ''' </summary>
     Private Function threadIsSuspended(ByVal oThreadState As System.Threading.ThreadState) As Boolean
 
-        If oThreadState = System.Threading.ThreadState.Suspended Or oThreadState = (System.Threading.ThreadState.Background Or System.Threading.ThreadState.Suspended) Or _
-            oThreadState = System.Threading.ThreadState.SuspendRequested Or oThreadState = (System.Threading.ThreadState.SuspendRequested Or System.Threading.ThreadState.Background) Then
+        If (oThreadState And (System.Threading.ThreadState.Suspended Or System.Threading.ThreadState.SuspendRequested)) <> 0 Then
             Return True
         Else
             Return False
@@ -628,8 +648,8 @@ Public Class main
 
         iNumThreads = trkThreads.Value
         lblThreads.Text = iNumThreads
-        ' Keeps the total equal to threads × iterations.
-        lblTotal.Text = CInt(iNumThreads) * CInt(txtItterations.Text)
+        ' Keeps the total equal to threads × iterations; Val makes an empty box 0.
+        lblTotal.Text = CInt(iNumThreads) * Val(txtItterations.Text)
 
         ' Live threads are adjusted only during a run; otherwise the new count takes effect at the
         ' next Start.
@@ -659,9 +679,10 @@ Public Class main
             ' ExecuteNonQuery still runs the SELECT and discards the rows. Any exception message
             ' becomes the result text.
             oCmd.ExecuteNonQuery()
-            dbConnection.Close()
         Catch ex As Exception
             csUser = Err.Description
+        Finally
+            dbConnection.Close()
         End Try
 
 
@@ -678,11 +699,11 @@ Public Class main
     End Sub
 
     Private Sub txtItterations_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtItterations.TextChanged
-        ' An empty box gives a total of 0. Any other non-numeric text makes CInt throw.
+        ' An empty box gives a total of 0, and so does other text, through Val.
         If txtItterations.Text = "" Then
             lblTotal.Text = 0
         Else
-            lblTotal.Text = CInt(iNumThreads) * CInt(txtItterations.Text)
+            lblTotal.Text = CInt(iNumThreads) * Val(txtItterations.Text)
         End If
 
     End Sub
@@ -747,9 +768,8 @@ Public Class main
             txtItterations.Text = "100"
         End If
 
-        ' Example: 3 threads with "100" gives 300. Empty or non-numeric iteration text makes CInt
-        ' throw here.
-        lblTotal.Text = CInt(iNumThreads) * CInt(txtItterations.Text)
+        ' Example: 3 threads with "100" gives 300. Val makes empty or non-numeric iteration text 0.
+        lblTotal.Text = CInt(iNumThreads) * Val(txtItterations.Text)
 
 
         If regValueExists("sleep") = True Then
@@ -781,7 +801,7 @@ Public Class main
 
     Private Sub saveSettings()
         Dim rk As RegistryKey
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\DBLoadTest")
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\DBLoadTest").Close()
         rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\DBLoadTest", _
                                                                        RegistryKeyPermissionCheck.ReadWriteSubTree, _
                                                                        RegistryRights.FullControl)
@@ -804,7 +824,7 @@ Public Class main
         rk.SetValue("itterations", txtItterations.Text)
         rk.SetValue("sleep", txtSleep.Text)
         rk.SetValue("clearcache", chkClearCache.Checked)
-
+        rk.Close()
 
     End Sub
 

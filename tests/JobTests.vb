@@ -48,6 +48,14 @@ Public Class JobTests
             Assert.Equal(3, log.Count(Function(l) l Like "* - sql1 time elapsed #*ms"))
         End Using
         Assert.Equal(3, RunningApp.Server("UPDATE loadruns SET n = n"))
+
+        ' The statement runs off the UI thread, which shows it started while it runs; no pause
+        Using app As New RunningApp()
+            app.StartRun("SELECT pg_sleep(2)", 1, sleep:="")
+            RunningApp.WaitFor(Function() app.LogLines().Any(Function(l) l.EndsWith(" - Executing sql1")))
+            Assert.DoesNotContain(app.LogLines(), Function(l) l.Contains(" - sql1 time elapsed "))
+            Assert.Equal("Execution finished: Finished", app.CloseMessageBox())
+        End Using
     End Sub
 
     <Fact>
@@ -56,6 +64,11 @@ Public Class JobTests
             app.StartRun("SELEC 1", 2)
             Assert.Equal("Execution finished: Finished", app.CloseMessageBox())
             Assert.Equal(2, app.LogLines().Count(Function(l) l.Contains(" - Error executing sql1. syntax error at or near ""SELEC""")))
+
+            ' So does a server that can't be reached
+            app.StartRun("SELECT 1", 1, connection:=RunningApp.ConnectionString.Replace("127.0.0.1", "127.0.0.1,1"))
+            Assert.Equal("Execution finished: Finished", app.CloseMessageBox())
+            Assert.Contains(app.LogLines(), Function(l) l.Contains(" - Error opening connection. "))
         End Using
     End Sub
 
@@ -63,6 +76,16 @@ Public Class JobTests
     Sub StopEndsTheRun()
         Using app As New RunningApp()
             Dim f As main = app.Form
+            ' A thread that ended its iterations while the total was raised stays ended when the track bar moves
+            app.StartRun("SELECT pg_sleep(0.3)", 2)
+            RunningApp.WaitFor(Function() app.Ui(Function() f.lblInfo.Text = "1"))
+            app.Ui(Sub() f.txtItterations.Text = "3")
+            RunningApp.WaitFor(Function() app.LogLines().Count(Function(l) l.Contains(" - sql1 time elapsed ")) = 2)
+            Thread.Sleep(300)
+            app.ScrollThreads()
+            Assert.Equal({"2", "3", "Stop"}, app.Ui(Function() {f.lblInfo.Text, f.lblTotal.Text, f.btnGo.Text}))
+            app.Click(f.btnGo)
+
             app.StartRun("SELECT * FROM tblProducts", 1000)
             RunningApp.WaitFor(Function() app.Ui(Function() f.lblInfo.Text <> "0"))
             ' The live threads follow the track bar and the run goes on
@@ -97,6 +120,10 @@ Public Class JobTests
             Assert.Equal("7", app.Ui(Function() f.lblTotal.Text))
             app.Ui(Sub() f.txtItterations.Text = "")
             Assert.Equal("0", app.Ui(Function() f.lblTotal.Text))
+            app.ScrollThreads()
+            Assert.Equal("0", app.Ui(Function() f.lblTotal.Text))
+            app.Ui(Sub() f.txtItterations.Text = "5a")
+            Assert.Equal("5", app.Ui(Function() f.lblTotal.Text))
             app.Ui(Sub()
                        f.txtItterations.Text = "4"
                        f.lblThreads.Text = ""
@@ -132,6 +159,14 @@ Public Class JobTests
             Dim f As main = app.Form
             Assert.Equal({RunningApp.ConnectionString, "SELECT 1", "5", "20", "5", "True"},
                          app.Ui(Function() {f.txtConStr.Text, f.txtSql1.Text, f.txtItterations.Text, f.txtSleep.Text, f.lblTotal.Text, f.chkClearCache.Checked.ToString}))
+            app.Ui(Sub()
+                       f.txtItterations.Text = ""
+                       f.chkClearCache.Checked = False
+                   End Sub)
+        End Using
+        ' An empty iterations box is kept as well, and the program starts with it
+        Using app As New RunningApp(keepSettings:=True)
+            Assert.Equal({"", "0"}, app.Ui(Function() {app.Form.txtItterations.Text, app.Form.lblTotal.Text}))
         End Using
     End Sub
 

@@ -50,14 +50,15 @@ Friend Class RunningApp
     End Sub
 
     ''' <summary>
-    ''' Starts a run of one statement against the SQL Server stand-in, 10 ms apart.
+    ''' Starts a run of one statement against the SQL Server stand-in, 10 ms apart unless told.
     ''' </summary>
-    Sub StartRun(ByVal sql As String, ByVal iterations As Integer, Optional ByVal clearCache As Boolean = False)
+    Sub StartRun(ByVal sql As String, ByVal iterations As Integer, Optional ByVal clearCache As Boolean = False,
+                 Optional ByVal sleep As String = "10", Optional ByVal connection As String = ConnectionString)
         Ui(Sub()
-               Form.txtConStr.Text = ConnectionString
+               Form.txtConStr.Text = connection
                Form.txtSql1.Text = sql
                Form.txtItterations.Text = iterations.ToString
-               Form.txtSleep.Text = "10"
+               Form.txtSleep.Text = sleep
                Form.chkClearCache.Checked = clearCache
            End Sub)
         Click(Form.btnGo)
