@@ -471,7 +471,7 @@ Public Class main
         If iNumThreads >= 1 Then
             ' Only a thread that was never started is started. A started one, running, suspended
             ' or finished, is resumed if it is suspended.
-            If (oT1.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT1.ThreadState) = True Then
                 oT1.Start()
             ElseIf threadIsSuspended(oT1.ThreadState) = True Then
                 oT1.Resume()
@@ -483,7 +483,7 @@ Public Class main
         End If
 
         If iNumThreads >= 2 Then
-            If (oT2.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT2.ThreadState) = True Then
                 oT2.Start()
             ElseIf threadIsSuspended(oT2.ThreadState) = True Then
                 oT2.Resume()
@@ -495,7 +495,7 @@ Public Class main
         End If
 
         If iNumThreads >= 3 Then
-            If (oT3.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT3.ThreadState) = True Then
                 oT3.Start()
             ElseIf threadIsSuspended(oT3.ThreadState) = True Then
                 oT3.Resume()
@@ -507,7 +507,7 @@ Public Class main
         End If
 
         If iNumThreads >= 4 Then
-            If (oT4.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT4.ThreadState) = True Then
                 oT4.Start()
             ElseIf threadIsSuspended(oT4.ThreadState) = True Then
                 oT4.Resume()
@@ -520,7 +520,7 @@ Public Class main
 
 
         If iNumThreads >= 5 Then
-            If (oT5.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT5.ThreadState) = True Then
                 oT5.Start()
             ElseIf threadIsSuspended(oT5.ThreadState) = True Then
                 oT5.Resume()
@@ -532,7 +532,7 @@ Public Class main
         End If
 
         If iNumThreads >= 6 Then
-            If (oT6.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT6.ThreadState) = True Then
                 oT6.Start()
             ElseIf threadIsSuspended(oT6.ThreadState) = True Then
                 oT6.Resume()
@@ -544,7 +544,7 @@ Public Class main
         End If
 
         If iNumThreads >= 7 Then
-            If (oT7.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT7.ThreadState) = True Then
                 oT7.Start()
             ElseIf threadIsSuspended(oT7.ThreadState) = True Then
                 oT7.Resume()
@@ -556,7 +556,7 @@ Public Class main
         End If
 
         If iNumThreads >= 8 Then
-            If (oT8.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT8.ThreadState) = True Then
                 oT8.Start()
             ElseIf threadIsSuspended(oT8.ThreadState) = True Then
                 oT8.Resume()
@@ -568,7 +568,7 @@ Public Class main
         End If
 
         If iNumThreads >= 9 Then
-            If (oT9.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT9.ThreadState) = True Then
                 oT9.Start()
             ElseIf threadIsSuspended(oT9.ThreadState) = True Then
                 oT9.Resume()
@@ -580,7 +580,7 @@ Public Class main
         End If
     
         If iNumThreads >= 10 Then
-            If (oT10.ThreadState And System.Threading.ThreadState.Unstarted) <> 0 Then
+            If threadIsUnstarted(oT10.ThreadState) = True Then
                 oT10.Start()
             ElseIf threadIsSuspended(oT10.ThreadState) = True Then
                 oT10.Resume()
@@ -613,6 +613,13 @@ Public Class main
         Else
             Return False
         End If
+    End Function
+
+    ''' <summary>
+    ''' True for a thread that was never started, whatever other flags are set.
+    ''' </summary>
+    Private Function threadIsUnstarted(ByVal oThreadState As System.Threading.ThreadState) As Boolean
+        Return (oThreadState And System.Threading.ThreadState.Unstarted) <> 0
     End Function
 
     ''' <summary>
