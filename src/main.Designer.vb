@@ -43,7 +43,7 @@ Partial Class main
         Me.Label2 = New System.Windows.Forms.Label()
         Me.txtSql1 = New System.Windows.Forms.TextBox()
         Me.Label8 = New System.Windows.Forms.Label()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnExit = New System.Windows.Forms.Button()
         Me.btnTest = New System.Windows.Forms.Button()
         Me.txtSql2 = New System.Windows.Forms.TextBox()
         Me.txtSql3 = New System.Windows.Forms.TextBox()
@@ -53,7 +53,7 @@ Partial Class main
         Me.txtSql7 = New System.Windows.Forms.TextBox()
         Me.txtSql8 = New System.Windows.Forms.TextBox()
         Me.btnViewLog = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnAbout = New System.Windows.Forms.Button()
         Me.GroupBox1.SuspendLayout()
         CType(Me.trkThreads, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -253,14 +253,14 @@ Partial Class main
         Me.Label8.TabIndex = 23
         Me.Label8.Text = "DB Load generator v1.0 (c) John Example"
         '
-        'Button1
+        'btnExit
         '
-        Me.Button1.Location = New System.Drawing.Point(481, 356)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(77, 45)
-        Me.Button1.TabIndex = 24
-        Me.Button1.Text = "Exit"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnExit.Location = New System.Drawing.Point(481, 356)
+        Me.btnExit.Name = "btnExit"
+        Me.btnExit.Size = New System.Drawing.Size(77, 45)
+        Me.btnExit.TabIndex = 24
+        Me.btnExit.Text = "Exit"
+        Me.btnExit.UseVisualStyleBackColor = True
         '
         'btnTest
         '
@@ -345,14 +345,14 @@ Partial Class main
         Me.btnViewLog.Text = "View log"
         Me.btnViewLog.UseVisualStyleBackColor = True
         '
-        'Button2
+        'btnAbout
         '
-        Me.Button2.Location = New System.Drawing.Point(558, 8)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(58, 20)
-        Me.Button2.TabIndex = 34
-        Me.Button2.Text = "About"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnAbout.Location = New System.Drawing.Point(558, 8)
+        Me.btnAbout.Name = "btnAbout"
+        Me.btnAbout.Size = New System.Drawing.Size(58, 20)
+        Me.btnAbout.TabIndex = 34
+        Me.btnAbout.Text = "About"
+        Me.btnAbout.UseVisualStyleBackColor = True
         '
         'main
         '
@@ -360,7 +360,7 @@ Partial Class main
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.LightSlateGray
         Me.ClientSize = New System.Drawing.Size(622, 440)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.btnAbout)
         Me.Controls.Add(Me.btnViewLog)
         Me.Controls.Add(Me.txtSql8)
         Me.Controls.Add(Me.txtSql7)
@@ -370,7 +370,7 @@ Partial Class main
         Me.Controls.Add(Me.txtSql3)
         Me.Controls.Add(Me.txtSql2)
         Me.Controls.Add(Me.btnTest)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnExit)
         Me.Controls.Add(Me.Label8)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.txtSql1)
@@ -412,7 +412,7 @@ Partial Class main
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents txtSql1 As System.Windows.Forms.TextBox
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnExit As System.Windows.Forms.Button
     Friend WithEvents btnTest As System.Windows.Forms.Button
     Friend WithEvents txtSql2 As System.Windows.Forms.TextBox
     Friend WithEvents txtSql3 As System.Windows.Forms.TextBox
@@ -423,6 +423,6 @@ Partial Class main
     Friend WithEvents txtSql8 As System.Windows.Forms.TextBox
     Friend WithEvents chkClearCache As System.Windows.Forms.CheckBox
     Friend WithEvents btnViewLog As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnAbout As System.Windows.Forms.Button
 
 End Class

@@ -187,7 +187,7 @@ Public Class JobTests
     <Fact>
     Sub AboutShowsTheUnlicencedCopyAndCloses()
         Using app As New RunningApp()
-            app.Click(app.Form.Button2)
+            app.Click(app.Form.btnAbout)
             Dim about As About = RunningApp.WaitFor(Function() app.Ui(Function() Application.OpenForms.OfType(Of About)().FirstOrDefault()))
             Assert.Contains("personal edition", app.Ui(Function() about.Label1.Text))
             Assert.Equal("This copy is registered to : * Unlicenced *", app.Ui(Function() about.Label2.Text))
@@ -200,7 +200,7 @@ Public Class JobTests
     <Fact>
     Sub RegisterRefusesAnInvalidCode()
         Using app As New RunningApp()
-            app.Click(app.Form.Button2)
+            app.Click(app.Form.btnAbout)
             Dim about As About = RunningApp.WaitFor(Function() app.Ui(Function() Application.OpenForms.OfType(Of About)().FirstOrDefault()))
             For Each code As String In {"not base64!", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("someone;2026-12-15;otherproduct;key"))}
                 app.Ui(Sub() about.txtRegKey.Text = code)
@@ -215,7 +215,7 @@ Public Class JobTests
     <Fact>
     Sub ExitEndsTheProgram()
         Using app As New RunningApp()
-            app.Click(app.Form.Button1)
+            app.Click(app.Form.btnExit)
             Assert.True(app.Ended(10))
         End Using
     End Sub
