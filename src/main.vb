@@ -33,7 +33,7 @@ Public Class main
     Dim bFinished As Boolean = False
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         iNumThreads = 1
 
         btnGo.Text = "Start"
@@ -651,7 +651,7 @@ Public Class main
     End Sub
 
 
-    Private Sub trkThreads_Scroll_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trkThreads.Scroll
+    Private Sub trkThreads_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trkThreads.Scroll
 
         iNumThreads = trkThreads.Value
         lblThreads.Text = iNumThreads
@@ -839,7 +839,7 @@ Public Class main
     ''' Every listed control saves all settings when it loses focus, and the checkbox saves on each
     ''' change.
     ''' </summary>
-    Private Sub txtConStr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtConStr.Leave, txtSql8.Leave, txtSql7.Leave, txtSql6.Leave, txtSql5.Leave, _
+    Private Sub settings_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtConStr.Leave, txtSql8.Leave, txtSql7.Leave, txtSql6.Leave, txtSql5.Leave, _
         txtSql4.Leave, txtSql3.Leave, txtSql2.Leave, txtSql1.Leave, txtSleep.Leave, txtItterations.Leave, trkThreads.Leave, chkClearCache.CheckedChanged
         saveSettings()
     End Sub
