@@ -18,16 +18,16 @@ Public Class main
     'Ini threads
 
     'Create a new thread that should run the function
-    Dim oT1 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT2 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT3 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT4 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT5 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT6 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT7 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT8 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT9 As New System.Threading.Thread(AddressOf doSql1)
-    Dim oT10 As New System.Threading.Thread(AddressOf doSql1)
+    Dim oT1 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT2 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT3 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT4 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT5 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT6 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT7 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT8 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT9 As New System.Threading.Thread(AddressOf doSql)
+    Dim oT10 As New System.Threading.Thread(AddressOf doSql)
 
     Dim iNumThreads As Integer
     Dim bFinished As Boolean = False
@@ -94,7 +94,7 @@ Public Class main
 
 
     ''' <summary>
-    ''' Calls from the worker threads in increaseLabel are passed to the UI thread, which owns the log.
+    ''' Calls from the worker threads in runIteration are passed to the UI thread, which owns the log.
     ''' </summary>
     Private Sub insertLog(ByVal sLogText As String)
         If Me.InvokeRequired Then
@@ -110,7 +110,7 @@ Public Class main
     ''' UI thread, and Val makes an empty box or other text 0. The For bound is evaluated once, so
     ''' editing the count mid-run does not change a running loop.
     ''' </summary>
-    Private Sub doSql1()
+    Private Sub doSql()
         'Execute the sql s
 
         Dim a As Integer
@@ -124,7 +124,7 @@ Public Class main
 
                 'Do sql 
 
-                increaseLabel()
+                runIteration()
             Next
         Catch ex As InvalidOperationException
         End Try
@@ -143,7 +143,7 @@ Public Class main
     ''' new connection, optionally clears the server caches, then executes each non-empty statement
     ''' from 1 to 8 in order on that one connection, logging each duration.
     ''' </summary>
-    Private Sub increaseLabel()
+    Private Sub runIteration()
 
         Dim oStopWatch As New Stopwatch
 
@@ -395,16 +395,16 @@ Public Class main
             btnGo.Text = "Stop"
             bFinished = False
             'Start threads
-            oT1 = New System.Threading.Thread(AddressOf doSql1)
-            oT2 = New System.Threading.Thread(AddressOf doSql1)
-            oT3 = New System.Threading.Thread(AddressOf doSql1)
-            oT4 = New System.Threading.Thread(AddressOf doSql1)
-            oT5 = New System.Threading.Thread(AddressOf doSql1)
-            oT6 = New System.Threading.Thread(AddressOf doSql1)
-            oT7 = New System.Threading.Thread(AddressOf doSql1)
-            oT8 = New System.Threading.Thread(AddressOf doSql1)
-            oT9 = New System.Threading.Thread(AddressOf doSql1)
-            oT10 = New System.Threading.Thread(AddressOf doSql1)
+            oT1 = New System.Threading.Thread(AddressOf doSql)
+            oT2 = New System.Threading.Thread(AddressOf doSql)
+            oT3 = New System.Threading.Thread(AddressOf doSql)
+            oT4 = New System.Threading.Thread(AddressOf doSql)
+            oT5 = New System.Threading.Thread(AddressOf doSql)
+            oT6 = New System.Threading.Thread(AddressOf doSql)
+            oT7 = New System.Threading.Thread(AddressOf doSql)
+            oT8 = New System.Threading.Thread(AddressOf doSql)
+            oT9 = New System.Threading.Thread(AddressOf doSql)
+            oT10 = New System.Threading.Thread(AddressOf doSql)
 
 
             ' Background threads do not keep the process alive when the form exits.
@@ -637,7 +637,7 @@ Public Class main
 
 
     ''' <summary>
-    ''' With the total at 0, the finish check in increaseLabel ends a run after its first iteration,
+    ''' With the total at 0, the finish check in runIteration ends a run after its first iteration,
     ''' until the total is recomputed.
     ''' </summary>
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
@@ -670,7 +670,7 @@ Public Class main
     Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTest.Click
 
         'Test the db connection
-        Dim csUser As String = ""
+        Dim sResult As String = ""
         Dim oCmd As SqlCommand
         Dim dbConnection As SqlConnection
 
@@ -687,20 +687,20 @@ Public Class main
             ' becomes the result text.
             oCmd.ExecuteNonQuery()
         Catch ex As Exception
-            csUser = Err.Description
+            sResult = Err.Description
         Finally
             dbConnection.Close()
         End Try
 
 
-        If csUser = "" Then
-            csUser = "Test ok."
+        If sResult = "" Then
+            sResult = "Test ok."
 
         End If
 
         Cursor = Cursors.Default
 
-        MsgBox(csUser, , "Test result")
+        MsgBox(sResult, , "Test result")
 
 
     End Sub
