@@ -601,12 +601,11 @@ Public Class main
     ''' Background|Unstarted, gives False.
     ''' </summary>
     Private Function threadIsRunning(ByVal oThreadState As System.Threading.ThreadState) As Boolean
-        Dim bRes As Integer = 0
+        Dim bRes As Boolean = False
 
         bRes = bRes Or oThreadState = System.Threading.ThreadState.Background
         bRes = bRes Or oThreadState = (System.Threading.ThreadState.Background Or System.Threading.ThreadState.WaitSleepJoin)
         bRes = bRes Or oThreadState = (System.Threading.ThreadState.Background Or System.Threading.ThreadState.Suspended)
-        bRes = bRes Or oThreadState = System.Threading.ThreadState.Background
 
         If bRes Then
             Return True
