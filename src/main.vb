@@ -655,7 +655,7 @@ Public Class main
         iNumThreads = trkThreads.Value
         lblThreads.Text = iNumThreads
         ' Keeps the total equal to threads × iterations; Val makes an empty box 0.
-        lblTotal.Text = CInt(iNumThreads) * Val(txtItterations.Text)
+        lblTotal.Text = iNumThreads * Val(txtItterations.Text)
 
         ' Live threads are adjusted only during a run; otherwise the new count takes effect at the
         ' next Start.
@@ -709,7 +709,7 @@ Public Class main
         If txtItterations.Text = "" Then
             lblTotal.Text = 0
         Else
-            lblTotal.Text = CInt(iNumThreads) * Val(txtItterations.Text)
+            lblTotal.Text = iNumThreads * Val(txtItterations.Text)
         End If
 
     End Sub
@@ -720,14 +720,13 @@ Public Class main
     ''' </summary>
     Private Function regValueExists(ByVal sKey As String) As Boolean
         Dim rk As RegistryKey
-        Dim tempString As String
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\DBLoadTest")
         rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\DBLoadTest", _
                                                                        RegistryKeyPermissionCheck.ReadWriteSubTree, _
                                                                        RegistryRights.FullControl)
 
         Try
-            tempString = rk.GetValue(sKey).ToString
+            rk.GetValue(sKey).ToString()
 
         Catch ex As Exception
             Return False
@@ -765,7 +764,7 @@ Public Class main
         ' iNumThreads is set before txtItterations is filled, because that box's TextChanged
         ' handler recomputes lblTotal from it.
         iNumThreads = trkThreads.Value
-        lblThreads.Text = CInt(trkThreads.Value)
+        lblThreads.Text = trkThreads.Value
 
 
         If regValueExists("itterations") = True Then
@@ -775,7 +774,7 @@ Public Class main
         End If
 
         ' Example: 3 threads with "100" gives 300. Val makes empty or non-numeric iteration text 0.
-        lblTotal.Text = CInt(iNumThreads) * Val(txtItterations.Text)
+        lblTotal.Text = iNumThreads * Val(txtItterations.Text)
 
 
         If regValueExists("sleep") = True Then
